@@ -1,0 +1,37 @@
+Option Compare Text
+Option Strict On
+
+
+''' <summary>
+''' Provides a history list of the most recently used items.
+''' </summary>
+<System.ComponentModel.TypeConverter("QuabeTro.Windows.Forms.AutoComplete.Design.StringSourceConverter, QuabeTro.Windows.Forms.AutoComplete.Design, Version=1.0.8.0, Culture=neutral, PublicKeyToken=351c1e2b8552ee8a")> _
+Public NotInheritable Class HistoryStringSource : Inherits SystemStringSourceBase
+
+#Region " System.Object Overrides "
+
+  Public Overrides Function ToString() As String
+    Return "History List"
+  End Function
+
+#End Region
+
+
+#Region " SystemStringSourceBase Overrides "
+
+  ''' <summary>
+  ''' Creates the shell history list. If creation fails, the error is traced when enabled and
+  ''' Nothing is returned, so callers must expect a missing list.
+  ''' </summary>
+  Friend Overrides Function CreateList() As Interop.IACList
+    Try
+      Return New Interop.ACLHistory
+    Catch ex As System.Exception
+      If Common.Switch.TraceError Then _
+        System.Diagnostics.Trace.WriteLine(ex.ToString(), "AutoComplete")
+    End Try
+  End Function
+
+#End Region
+
+End Class
