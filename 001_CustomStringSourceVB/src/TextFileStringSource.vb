@@ -23,7 +23,7 @@ Public Class TextFileStringSource
 		_Strings = New StringCollection
 	End Sub
 
-	Public Sub AddString(ByVal s As String)
+	Public Sub AddString(ByVal s As String) Implements IStringSource.AddString
 		' The duplicate test uses StringCollection's case-sensitive comparison, so lines
 		' differing only in case are both kept despite Option Compare Text. Null and empty
 		' strings are skipped.
@@ -43,11 +43,11 @@ Public Class TextFileStringSource
 		End Get
 	End Property
 
-	Public Sub RemoveString(ByVal s As String)
+	Public Sub RemoveString(ByVal s As String) Implements IStringSource.RemoveString
 		_Strings.Remove(s)
 	End Sub
 
-	Public Sub Load()
+	Public Sub Load() Implements IStringSource.Load
 		' A missing file is not an error; the source simply stays empty.
 		If Not File.Exists(_FileName) Then Return
 		Dim sr As StreamReader = New StreamReader(_FileName)
@@ -62,7 +62,7 @@ Public Class TextFileStringSource
 		End Try
 	End Sub
 
-	Public Sub Save()
+	Public Sub Save() Implements IStringSource.Save
 		' Overwrites the whole file with one string per line, in insertion order.
 		Dim sw As StreamWriter = New StreamWriter(_FileName, False)
 		Try

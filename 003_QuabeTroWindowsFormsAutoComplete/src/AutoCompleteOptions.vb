@@ -11,4 +11,5 @@ Public Enum AutoCompleteOptions
   RightToLeftReading = &H40
   UpDownKeyDropsList = &H20
   UseTabKey = &H10
+  AllowAddItem = &H80
 End Enum

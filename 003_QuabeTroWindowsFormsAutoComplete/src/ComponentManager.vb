@@ -7,7 +7,7 @@ Partial Friend NotInheritable Class ComponentManager
   Implements IComponentManager, IDisposable
 
   ' Event that is raised when the object is disposed.
-  Public Event Disposed As EventHandler
+  Public Event Disposed As EventHandler Implements IComponentManager.Disposed
 
 
 #Region "Static Member Variables"
@@ -631,7 +631,7 @@ Partial Friend NotInheritable Class ComponentManager
   ''' will create a new object.
   ''' </summary>
   Private Sub ReleaseAutoCompleteObject()
-    If Not _AutoCompleteObject Is Nothing Then
+    If Not _AutoCompleteObject Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(_AutoCompleteObject) Then
       System.Runtime.InteropServices.Marshal.ReleaseComObject(_AutoCompleteObject)
     End If
     _AutoCompleteObject = Nothing

@@ -325,12 +325,12 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
     Dim mgr As IComponentManager = GetComponentManager(ctl)
     If mgr Is Nothing Then Return False
     ' Options are written only when they differ from AutoCompleteOptions.Default.
-    Return mgr.Options <> Interop.AutoCompleteOptions.Default
+    Return mgr.Options <> AutoCompleteOptions.Default
   End Function
   Private Sub ResetOptions(ByVal ctl As IComponent)
     Dim mgr As IComponentManager = GetComponentManager(ctl)
     If Not mgr Is Nothing Then
-      mgr.Options = Interop.AutoCompleteOptions.Default
+      mgr.Options = AutoCompleteOptions.Default
     End If
   End Sub
   <EditorBrowsable(EditorBrowsableState.Always)> _
@@ -494,7 +494,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
 
   End Function
 
-  Private ReadOnly Property DesignMode() As Boolean Implements IFormManagerService.DesignMode
+  Friend ReadOnly Property DesignMode() As Boolean Implements IFormManagerService.DesignMode
     Get
       Return MyBase.DesignMode
     End Get
@@ -1065,7 +1065,7 @@ Friend Class DataStringSource : Implements IStringSource
   End Property
   ' Returns "" if an error occurs
   Public ReadOnly Property Item( _
-    ByVal index As Integer) As String
+    ByVal index As Integer) As String Implements IStringSource.Item
     Get
       ' An out-of-range index, an unreadable property or a Nothing value all give "".
       Try

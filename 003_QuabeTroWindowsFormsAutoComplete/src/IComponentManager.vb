@@ -29,4 +29,6 @@ Public Interface IComponentManager
   ' </remarks>
   Sub UpdateStringSource()
 
+  Event Disposed As EventHandler
+
 End Interface

@@ -29,4 +29,7 @@ Public Interface IStringSource
     ''' <returns>the number of strings avaialabel to aid in choosing strings</returns>
     ReadOnly Property Count() As Integer
 
+    ''' <returns>the string at the given index, from 0 to Count - 1</returns>
+    Default ReadOnly Property Item(index As Integer) As String
+
 End Interface

@@ -164,7 +164,7 @@ namespace CustomAutoCompleteCS
 			this.ServicesCombo.Location = new System.Drawing.Point(113, 23);
 			this.ServicesCombo.Name = "ServicesCombo";
 			this.formManager1.SetNamespace(this.ServicesCombo, "ServicesCombo");
-			this.formManager1.SetOptions(this.ServicesCombo, QuabeTro.Windows.Forms.AutoComplete.AutoCompleteOptions.Enabled);
+			this.formManager1.SetOptions(this.ServicesCombo, QuabeTro.Windows.Forms.AutoComplete.AutoCompleteOptions.AutoSuggest);
 			this.ServicesCombo.Size = new System.Drawing.Size(320, 21);
 			this.ServicesCombo.TabIndex = 1;
 			this.ServicesCombo.ValueMember = "ServiceName";
