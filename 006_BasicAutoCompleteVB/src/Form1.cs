@@ -53,7 +53,7 @@ namespace BasicAutoCompleteVB
 			this.FormManager1.SetNamespace( this.TextBox1, "TextBox1" );
 			this.Label3.Location = new Point( 120, 66 );
 			this.Label3.Size = new Size( 344, 20 );
-			this.Label3.Text = "Suggests what was typed here before; it is saved when you leave the box.";
+			this.Label3.Text = "Suggests what was typed here before, saved on leaving the box.";
 			//
 			// Label4, TextBox2, Label5: File System
 			//
