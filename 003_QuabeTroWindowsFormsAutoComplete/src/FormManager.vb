@@ -952,10 +952,11 @@ Friend Class DataStringSource : Implements IStringSource
         ' Extract property name
         dataMember = dataMember.Substring(lastDotIndex + 1)
       Else
-        ' Simple binding - extract currency manager
-        myCurrencyManager = CType( _
+        ' Simple binding - extract currency manager; a source that is no list has none
+        myCurrencyManager = TryCast( _
           fakeForm.BindingContext(dataSource), CurrencyManager)
       End If
+      If myCurrencyManager Is Nothing Then Return Nothing
 
       Return myCurrencyManager.List
     Finally
