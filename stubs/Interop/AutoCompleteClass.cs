@@ -16,10 +16,16 @@ namespace QuabeTro.Windows.Forms.AutoComplete.Interop
 		static readonly Dictionary<TextBox, AutoCompleteClass> Attached = new Dictionary<TextBox, AutoCompleteClass>();
 
 		TextBox _box;
+		Control _parent;
 		object _list;
 		uint _options;
 		bool _enabled = true;
 		string _expanded;
+
+		static AutoCompleteClass()
+		{
+			User32.Register();
+		}
 
 		public void Init(IntPtr hwndEdit, object list, string regKeyPath, string quickComplete)
 		{
@@ -32,6 +38,9 @@ namespace QuabeTro.Windows.Forms.AutoComplete.Interop
 			_box = box;
 			_list = list;
 			_box.GotFocus += OnGotFocus;
+			// The inner edit of a combo box or grid gets no focus of its own: its owner does.
+			_parent = box.Parent;
+			if (_parent != null) _parent.GotFocus += OnGotFocus;
 			_box.TextChanged += OnTextChanged;
 			_box.Disposed += OnDisposed;
 			_box.AutoCompleteSource = AutoCompleteSource.CustomSource;
@@ -109,6 +118,7 @@ namespace QuabeTro.Windows.Forms.AutoComplete.Interop
 		{
 			if (_box == null) return;
 			_box.GotFocus -= OnGotFocus;
+			if (_parent != null) _parent.GotFocus -= OnGotFocus;
 			_box.TextChanged -= OnTextChanged;
 			_box.Disposed -= OnDisposed;
 			if (Attached.TryGetValue(_box, out AutoCompleteClass current) && current == this)
