@@ -2,41 +2,6 @@ Imports Microsoft.Win32
 
 Public Class FormManagerTests
 
-  ''' <summary>A source of fixed strings, as a program of its own would write one.</summary>
-  Private Class ListSource : Implements IStringSource
-    Public ReadOnly Strings As New List(Of String)
-    Public Loaded, Saved As Integer
-    Public Sub New(ByVal ParamArray strings() As String)
-      Me.Strings.AddRange(strings)
-    End Sub
-    Public Sub Load() Implements IStringSource.Load
-      Loaded += 1
-    End Sub
-    Public Sub Save() Implements IStringSource.Save
-      Saved += 1
-    End Sub
-    Public Sub AddString(ByVal s As String) Implements IStringSource.AddString
-      If s <> "" Then Strings.Add(s)
-    End Sub
-    Public Sub RemoveString(ByVal s As String) Implements IStringSource.RemoveString
-      Strings.Remove(s)
-    End Sub
-    Public ReadOnly Property Count As Integer Implements IStringSource.Count
-      Get
-        Return Strings.Count
-      End Get
-    End Property
-    Default Public ReadOnly Property Item(ByVal index As Integer) As String Implements IStringSource.Item
-      Get
-        Return Strings(index)
-      End Get
-    End Property
-  End Class
-
-  Private Shared Function Suggestions(ByVal box As TextBox) As String()
-    Return box.AutoCompleteCustomSource.Cast(Of String)().ToArray()
-  End Function
-
   <Fact>
   Public Sub ReminderComesUpAfterAFormManagerIsCreated()
     UI.Run(Sub()
@@ -55,7 +20,7 @@ Public Class FormManagerTests
              Dim source As New ListSource("Alpha", "Beta")
              Using form As Form = UI.ShowForm(manager, Sub() manager.SetStringSource(box, source), box, other)
                Assert.Equal(1, source.Loaded)
-               Assert.Equal(New String() {"Alpha", "Beta"}, Suggestions(box))
+               Assert.Equal(New String() {"Alpha", "Beta"}, UI.Suggestions(box))
                Assert.Equal(AutoCompleteMode.Suggest, box.AutoCompleteMode)
 
                manager.SetOptions(box, AutoCompleteOptions.AutoSuggest Or AutoCompleteOptions.AutoAppend)
@@ -69,7 +34,7 @@ Public Class FormManagerTests
                other.Focus()
                box.Focus()
                UI.Pump()
-               Assert.Equal(New String() {"Gamma"}, Suggestions(box))
+               Assert.Equal(New String() {"Gamma"}, UI.Suggestions(box))
              End Using
            End Sub)
   End Sub
@@ -127,9 +92,9 @@ Public Class FormManagerTests
                Dim manager As New FormManager
                Using form As Form = UI.ShowForm(manager, Sub() manager.SetStringSource(box, New FileSystemStringSource), box)
                  box.Text = folder & IO.Path.DirectorySeparatorChar & "b"
-                 Array.Sort(Suggestions(box))
+                 Array.Sort(UI.Suggestions(box))
                  Dim expected As String() = {IO.Path.Combine(folder, "alpha"), IO.Path.Combine(folder, "beta.txt")}
-                 Dim actual As String() = Suggestions(box)
+                 Dim actual As String() = UI.Suggestions(box)
                  Array.Sort(actual)
                  Assert.Equal(expected, actual)
                End Using
@@ -156,8 +121,8 @@ Public Class FormManagerTests
                                                          manager.SetStringSource(history, New HistoryStringSource)
                                                          manager.SetStringSource(recent, New MostRecentlyUsedStringSource)
                                                        End Sub, history, recent)
-               Assert.Equal(New String() {"http://one.example/", "http://two.example/"}, Suggestions(history))
-               Assert.Equal(New String() {"calc", "notepad"}, Suggestions(recent))
+               Assert.Equal(New String() {"http://one.example/", "http://two.example/"}, UI.Suggestions(history))
+               Assert.Equal(New String() {"calc", "notepad"}, UI.Suggestions(recent))
              End Using
            End Sub)
   End Sub
@@ -169,7 +134,7 @@ Public Class FormManagerTests
                form.Show()
                UI.Pump()
                Dim box As TextBox = CType(form.Controls("textBox1"), TextBox)
-               Assert.Contains("Grapefruit", Suggestions(box))
+               Assert.Contains("Grapefruit", UI.Suggestions(box))
              End Using
            End Sub)
   End Sub
@@ -183,13 +148,13 @@ Public Class FormManagerTests
                Dim company As TextBox = CType(form.Controls("txtCompanyName"), TextBox)
                company.Focus()
                UI.Pump()
-               Assert.Contains("Alpine Outfitters", Suggestions(company))
+               Assert.Contains("Alpine Outfitters", UI.Suggestions(company))
                Dim grid As DataGrid = CType(form.Controls("CustomersGrid"), DataGrid)
                Dim column As DataGridTextBoxColumn = CType(grid.TableStyles(0).GridColumnStyles("ContactName"), DataGridTextBoxColumn)
                grid.Focus()
                grid.CurrentCell = New DataGridCell(1, 1)
                UI.Pump()
-               Assert.Contains("Anna Berger", Suggestions(column.TextBox))
+               Assert.Contains("Anna Berger", UI.Suggestions(column.TextBox))
              End Using
            End Sub)
   End Sub

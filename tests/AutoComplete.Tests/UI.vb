@@ -87,4 +87,8 @@ Public NotInheritable Class UI
     Return form
   End Function
 
+  Public Shared Function Suggestions(ByVal box As TextBox) As String()
+    Return box.AutoCompleteCustomSource.Cast(Of String)().ToArray()
+  End Function
+
 End Class
