@@ -204,9 +204,8 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
   ''' 
   Private Shared Sub RegisterNagScreenDisplayRequest()
 
-    ' While modal UI is suppressed, the request is only recorded. It is shown when
-    ' SuppressModalUIStatic is set back to False; the instance SuppressModalUI setter does not
-    ' show it.
+    ' While modal UI is suppressed, the request is only recorded. It is shown when suppression
+    ' is turned off again, through SuppressModalUIStatic or the instance SuppressModalUI setter.
     If _SuppressModalUI Then
       ' Handle a potential scenario of where the host windows forms designer is 
       ' reloading the Windows.Designer.cs (.vb) file in to a CodeDOM and during this
@@ -506,7 +505,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
     End Get
     Set(ByVal Value As Boolean)
       ' The field is shared, so this affects every FormManager in the AppDomain.
-      FormManager._SuppressModalUI = Value
+      FormManager.SuppressModalUIStatic = Value
     End Set
   End Property
 
@@ -774,9 +773,8 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
     Set(ByVal Value As Boolean)
       FormManager._SuppressModalUI = Value
 
-      ' Only the shared setter flushes a pending reminder. Clearing suppression through
-      ' IFormManagerService.SuppressModalUI assigns the field and leaves any pending request
-      ' waiting.
+      ' Clearing suppression, here or through IFormManagerService.SuppressModalUI, shows a
+      ' reminder that came due meanwhile.
       If Not FormManager._SuppressModalUI AndAlso _
         FormManager._PendingNagScreenDisplay Then
         ' The design of my Nag regime delays the display of a Nag screen
@@ -829,7 +827,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
 
       ' Query registry to locate Design assembly file
       Dim installDir As String = _
-        Common.GetUserSetting("InstallDir", GetType(FormManager).Assembly.Location)
+        Common.GetUserSetting("InstallDir", System.IO.Path.GetDirectoryName(GetType(FormManager).Assembly.Location))
 
       Dim fileName As String = _
         System.IO.Path.Combine(installDir, _

@@ -231,15 +231,34 @@ Public NotInheritable Class FormManagerDesigner
     End Get
   End Property
 
+  ''' <summary>
+  ''' Traces each assembly loaded in the AppDomain with its code base and location, to show
+  ''' which FormManager the designer's component came from.
+  ''' </summary>
   Private Sub DumpLoadedAssemblies()
+    If Not Common.Switch.TraceError Then Return
+    For Each assm As System.Reflection.Assembly In AppDomain.CurrentDomain.GetAssemblies()
+      Trace.WriteLine(String.Format("{0}: code base '{1}', location '{2}'", assm.FullName, GetAssemblyCodeBase(assm), GetAssemblyLocation(assm)), "AutoComplete")
+    Next
   End Sub
 
+  ''' <summary>
+  ''' A dynamic assembly has neither a code base nor a location, and gives "".
+  ''' </summary>
   Private Function GetAssemblyCodeBase(ByVal assm As System.Reflection.Assembly) As String
-    Return Nothing
+    Try
+      Return assm.CodeBase
+    Catch ex As Exception
+      Return ""
+    End Try
   End Function
 
   Private Function GetAssemblyLocation(ByVal assm As System.Reflection.Assembly) As String
-    Return Nothing
+    Try
+      Return assm.Location
+    Catch ex As Exception
+      Return ""
+    End Try
   End Function
 
 #End Region
