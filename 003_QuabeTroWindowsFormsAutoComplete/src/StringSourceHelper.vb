@@ -34,9 +34,10 @@ Public NotInheritable Class StringSourceHelper
     Do While source.Count > 0
       source.RemoveString(source(0))
     Loop
-    ' An empty string splits into one empty element, so it adds one empty string. A trailing
-    ' CRLF likewise adds an empty last line.
-    Dim lines As String() = Split(strings, vbCrLf)
+    ' Lines end with CRLF, or with LF as a text box under Mono gives them. An empty string
+    ' splits into one empty element, so it adds one empty string. A trailing line end likewise
+    ' adds an empty last line.
+    Dim lines As String() = Split(Replace(strings, vbCrLf, vbLf), vbLf)
     For Each line As String In lines
       source.AddString(line)
     Next
