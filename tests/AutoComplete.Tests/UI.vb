@@ -52,11 +52,29 @@ Public NotInheritable Class UI
     Next
   End Sub
 
+  Private Shared ReadOnly _Dialogs As New Dictionary(Of String, Action(Of Form))
+
+  ''' <summary>The next time a dialog of that type comes up, the action does what the user would.</summary>
+  Public Shared Sub OnDialog(ByVal typeName As String, ByVal action As Action(Of Form))
+    _Dialogs(typeName) = action
+  End Sub
+
+  Public Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+    Return CType(parent.Controls.Find(name, True)(0), T)
+  End Function
+
   Private Shared Sub CloseReminder(ByVal sender As Object, ByVal e As EventArgs)
     For Each form As Form In Application.OpenForms
-      If form.GetType().Name = "NagScreenDialog" AndAlso form.Visible Then
+      Dim name As String = form.GetType().Name
+      If Not form.Visible Then Continue For
+      If name = "NagScreenDialog" Then
         If ReminderText Is Nothing Then ReminderText = form.Controls("InfoLabel").Text
         CType(form.AcceptButton, Button).PerformClick()
+        Exit For
+      ElseIf _Dialogs.ContainsKey(name) Then
+        Dim action As Action(Of Form) = _Dialogs(name)
+        _Dialogs.Remove(name)
+        action(form)
         Exit For
       End If
     Next
