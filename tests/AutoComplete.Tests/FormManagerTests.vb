@@ -92,7 +92,6 @@ Public Class FormManagerTests
                Dim manager As New FormManager
                Using form As Form = UI.ShowForm(manager, Sub() manager.SetStringSource(box, New FileSystemStringSource), box)
                  box.Text = folder & IO.Path.DirectorySeparatorChar & "b"
-                 Array.Sort(UI.Suggestions(box))
                  Dim expected As String() = {IO.Path.Combine(folder, "alpha"), IO.Path.Combine(folder, "beta.txt")}
                  Dim actual As String() = UI.Suggestions(box)
                  Array.Sort(actual)

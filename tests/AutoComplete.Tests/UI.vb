@@ -5,9 +5,9 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs every Windows Forms step of the tests on one thread, as a program's UI thread would, and
-''' closes the evaluation reminder with its OK button whenever it comes up while messages are
-''' pumped.
+''' Runs every Windows Forms step of the tests on one thread, as a program's UI thread would. While
+''' messages are pumped, it closes the evaluation reminder with its OK button whenever it comes up,
+''' and answers the dialogs that a test expects.
 ''' </summary>
 Public NotInheritable Class UI
 
@@ -45,7 +45,7 @@ Public NotInheritable Class UI
 
   Private Shared Sub Work()
     _Closer = New System.Windows.Forms.Timer With {.Interval = 50}
-    AddHandler _Closer.Tick, AddressOf CloseReminder
+    AddHandler _Closer.Tick, AddressOf AnswerDialogs
     _Closer.Start()
     For Each action As Action In _Work.GetConsumingEnumerable()
       action()
@@ -63,7 +63,7 @@ Public NotInheritable Class UI
     Return CType(parent.Controls.Find(name, True)(0), T)
   End Function
 
-  Private Shared Sub CloseReminder(ByVal sender As Object, ByVal e As EventArgs)
+  Private Shared Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
     For Each form As Form In Application.OpenForms
       Dim name As String = form.GetType().Name
       If Not form.Visible Then Continue For
