@@ -35,6 +35,8 @@ Public Class DataGridTextBoxColumnWrapper
         AddHandler column.DataGridTableStyle.DataGrid.CurrentCellChanged, AddressOf HandleDataGridCurrentCellChanged
     End Sub
     Protected Overrides Function GetEditControlHandleImpl() As System.IntPtr
+        ' No handle while the grid has none, so the text box is not created outside the grid.
+        If IsColumnValid(Me.Column) AndAlso Not Me.Column.DataGridTableStyle.DataGrid.IsHandleCreated Then Return IntPtr.Zero
         Return Me.Column.TextBox.Handle
     End Function
     Protected Overrides Function GetEditControlTextImpl() As String

@@ -154,6 +154,8 @@ Public Class FormManagerTests
                grid.CurrentCell = New DataGridCell(1, 1)
                UI.Pump()
                Assert.Contains("Anna Berger", UI.Suggestions(column.TextBox))
+               ' The cell's editor lies in the grid, so it shows what is typed and the drop-down opens under it.
+               Assert.Equal(grid.PointToScreen(column.TextBox.Location), column.TextBox.PointToScreen(Point.Empty))
              End Using
            End Sub)
   End Sub
