@@ -34,8 +34,9 @@ Friend Class StringSourceACListAdapter : Implements UCOMIEnumString, Interop.IAC
     Try
       Dim returned As Integer
 
-      ' Example: Count 10, _Current 7, celt 5 copies 3 strings and returns 1. It returns 0 only
-      ' when exactly celt strings were filled.
+      ' Example: Count 10, _Current 7, celt 5 copies 3 strings, sets pceltFetched to 3 and
+      ' returns 1. It returns 0 only when exactly celt strings were filled.
+      pceltFetched = 0
       returned = _Source.Count - _Current
       If returned > 0 Then
         If returned > celt Then returned = celt
@@ -44,6 +45,7 @@ Friend Class StringSourceACListAdapter : Implements UCOMIEnumString, Interop.IAC
         For i = 0 To returned - 1
           rgelt(i) = _Source(_Current)
           _Current += 1
+          pceltFetched += 1
         Next
       End If
 
@@ -55,6 +57,8 @@ Friend Class StringSourceACListAdapter : Implements UCOMIEnumString, Interop.IAC
     Catch ex As System.Exception
       If Common.Switch.TraceError Then _
         System.Diagnostics.Trace.WriteLine(ex.ToString(), "AutoComplete")
+      ' Fewer than celt strings were filled; pceltFetched counts those that were.
+      Return 1
     End Try
   End Function
 

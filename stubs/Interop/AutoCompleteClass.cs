@@ -74,7 +74,8 @@ namespace QuabeTro.Windows.Forms.AutoComplete.Interop
 			_box.AutoCompleteMode = mode;
 		}
 
-		// Reads the list from its start: Reset, then Next until it returns non-zero.
+		// Reads the list from its start: Reset, then Next until it returns non-zero or fetches
+		// nothing; only the fetched count tells how many strings came back.
 		void Fill()
 		{
 			AutoCompleteStringCollection strings = new AutoCompleteStringCollection();
@@ -82,11 +83,8 @@ namespace QuabeTro.Windows.Forms.AutoComplete.Interop
 			{
 				string[] one = new string[1];
 				enumerator.Reset();
-				while (enumerator.Next(1, one, out _) == 0 && one[0] != null)
-				{
+				while (enumerator.Next(1, one, out int fetched) == 0 && fetched == 1)
 					strings.Add(one[0]);
-					one[0] = null;
-				}
 			}
 			_box.AutoCompleteCustomSource = strings;
 		}
