@@ -89,6 +89,8 @@ Public NotInheritable Class RegistryStringSource : Implements IStringSource
 
   Private Sub IStringSource_RemoveString(ByVal s As String) Implements IStringSource.RemoveString
     If _List.ContainsKey(s) Then
+      ' A string added since the last Load or Save is not written by Save either.
+      _ListToAdd.Remove(_List.GetKey(_List.IndexOfKey(s)))
       _List.Remove(s)
       _ListToRemove.Add(s)
     End If

@@ -26,6 +26,8 @@ Public Class StringSourceTests
     Assert.Equal(New String() {"Bern", "Zurich"}, {reloaded(0), reloaded(1)})
     reloaded.RemoveString("Bern")
     reloaded.AddString("Geneva")
+    reloaded.AddString("Basel")
+    reloaded.RemoveString("Basel")
     reloaded.Save()
     source.Load()
     Assert.Equal(New String() {"Geneva", "Zurich"}, {source(0), source(1)})
