@@ -128,6 +128,15 @@ Public Class DesignTimeTests
 
   ''' <summary>Runs in a program whose folder lacks the design assembly.</summary>
   Public Class Probe : Inherits MarshalByRefObject
+    ''' <summary>The library and its interop come from that folder, not from the program's.</summary>
+    Public Sub LoadLibraryFrom(ByVal folder As String)
+      AddHandler AppDomain.CurrentDomain.AssemblyResolve,
+        Function(sender, args)
+          Dim name As String = New Reflection.AssemblyName(args.Name).Name
+          If name <> "QuabeTro.Windows.Forms.AutoComplete" AndAlso name <> "QuabeTro.Windows.Forms.AutoComplete.Interop" Then Return Nothing
+          Return Reflection.Assembly.LoadFrom(IO.Path.Combine(folder, name & ".dll"))
+        End Function
+    End Sub
     Public Function DesignerLocation() As String
       FormManager.IsComponentWrapperFactoryRegistered(Nothing)
       Dim designer As DesignerAttribute = CType(TypeDescriptor.GetAttributes(GetType(FormManager))(GetType(DesignerAttribute)), DesignerAttribute)
@@ -135,31 +144,43 @@ Public Class DesignTimeTests
     End Function
   End Class
 
-  <Fact>
-  Public Sub DesignAssemblyIsLoadedFromTheInstallFolderWhenNotBesideTheProgram()
+  ''' <summary>
+  ''' The folder the design assembly is loaded from, with that InstallDir setting and the library
+  ''' beside the program, or with no setting and the library in the test's own folder.
+  ''' </summary>
+  Private Shared Function DesignerFolder(ByVal installDir As String) As String
     Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
     Dim program As String = IO.Path.Combine(IO.Path.GetTempPath(), "acprogram" & Guid.NewGuid().ToString("N"))
     IO.Directory.CreateDirectory(program)
     For Each name As String In {"QuabeTro.Windows.Forms.AutoComplete.dll", "QuabeTro.Windows.Forms.AutoComplete.Interop.dll", "AutoComplete.Tests.dll", "xunit.core.dll", "xunit.abstractions.dll"}
-      IO.File.Copy(IO.Path.Combine(bin, name), IO.Path.Combine(program, name))
+      If installDir IsNot Nothing OrElse Not name.StartsWith("QuabeTro") Then IO.File.Copy(IO.Path.Combine(bin, name), IO.Path.Combine(program, name))
     Next
     Using settings As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Common.RegistrySubkeyName)
-      settings.SetValue("InstallDir", bin)
+      If installDir IsNot Nothing Then settings.SetValue("InstallDir", installDir)
       settings.SetValue("SuppressNoDesignerMsg", "yes")
       settings.Flush()
     End Using
     Dim domain As AppDomain = AppDomain.CreateDomain("program", Nothing, New AppDomainSetup With {.ApplicationBase = program})
     Try
       Dim probe As Probe = CType(domain.CreateInstanceAndUnwrap(GetType(Probe).Assembly.FullName, GetType(Probe).FullName), Probe)
-      Assert.Equal(IO.Path.GetFullPath(bin).TrimEnd("/"c), IO.Path.GetDirectoryName(probe.DesignerLocation()))
+      If installDir Is Nothing Then probe.LoadLibraryFrom(bin)
+      Return IO.Path.GetDirectoryName(probe.DesignerLocation())
     Finally
       AppDomain.Unload(domain)
       Using settings As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Common.RegistrySubkeyName)
-        settings.DeleteValue("InstallDir")
+        settings.DeleteValue("InstallDir", False)
         settings.DeleteValue("SuppressNoDesignerMsg")
       End Using
       IO.Directory.Delete(program, True)
     End Try
+  End Function
+
+  <Fact>
+  Public Sub DesignAssemblyIsLoadedFromTheInstallFolderWhenNotBesideTheProgram()
+    Dim bin As String = IO.Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory).TrimEnd("/"c)
+    Assert.Equal(bin, DesignerFolder(bin))
+    ' With no setting, the install folder is the library's own.
+    Assert.Equal(bin, DesignerFolder(Nothing))
   End Sub
 
 End Class
