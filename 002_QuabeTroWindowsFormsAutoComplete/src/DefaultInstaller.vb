@@ -61,6 +61,7 @@ Public Class DefaultInstaller
 
     'Overrides Components.Installer.Install to add some code
     Public Overrides Sub Install(ByVal stateSaver As System.Collections.IDictionary)
+        MyBase.Install(stateSaver)
         Me.ExecHelixoftHelpReg(RegisterCmdLine)
     End Sub
 
