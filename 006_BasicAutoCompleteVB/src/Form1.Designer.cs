@@ -6,6 +6,7 @@ namespace BasicAutoCompleteVB
 {
 	public partial class Form1 : Form
 	{
+		[System.STAThread]
 		public static void Main()
 		{
 			Application.Run( new Form1() );
