@@ -93,13 +93,13 @@ Friend NotInheritable Class OptionsEditorControl
 #Region " Public Methods "
 
 	''' <summary>
-	''' This is rebuilt from the checked items on every read and is zero when none is checked.
-	''' AllowAddItem is never listed, so it is always cleared here, even if it was set on input.
+	''' This is rebuilt from the checked items on every read. AllowAddItem is never listed, so
+	''' it is kept as it was set on input; without it, this is zero when none is checked.
 	''' </summary>
 	Public ReadOnly Property Options() As AutoCompleteOptions
 		Get
 
-			Dim result As AutoCompleteOptions
+			Dim result As AutoCompleteOptions = _Options And AutoCompleteOptions.AllowAddItem
 			Dim opt As Object
 
 			For Each opt In lstOptions.CheckedItems

@@ -73,6 +73,7 @@ Public Class DesignTimeTests
                              UI.Find(Of Button)(control, "cmdOK").PerformClick()
                            End Sub
              Assert.Equal(AutoCompleteOptions.Default Or AutoCompleteOptions.AutoAppend, options.EditValue(service, service, AutoCompleteOptions.Default))
+             Assert.Equal(AutoCompleteOptions.Default Or AutoCompleteOptions.AutoAppend Or AutoCompleteOptions.AllowAddItem, options.EditValue(service, service, AutoCompleteOptions.Default Or AutoCompleteOptions.AllowAddItem))
              service.Act = Sub(control)
                              checkAppend(control)
                              UI.Find(Of Button)(control, "cmdCancel").PerformClick()
