@@ -37,24 +37,28 @@ Public Class OptionsEditor
 
 		If _EditorService IsNot Nothing Then
 
-			Dim control As OptionsEditorControl = _
+			Using control As OptionsEditorControl = _
 				New OptionsEditorControl(CType(value, AutoCompleteOptions))
 
-			AddHandler control.ButtonPressed, _
-				AddressOf OnButtonPressed
+				AddHandler control.ButtonPressed, _
+					AddressOf OnButtonPressed
 
-			' Drop down la liste.
-			_EditorService.DropDownControl(control)
+				' Drop down la liste.
+				_EditorService.DropDownControl(control)
 
-			' DropDownControl blocks until the drop-down closes, so OK and Options are read
-			' after the user has chosen.
-			If control.OK Then
-				Return control.Options
-			Else
-				Return value
-			End If
+				' DropDownControl blocks until the drop-down closes, so OK and Options are read
+				' after the user has chosen.
+				If control.OK Then
+					Return control.Options
+				Else
+					Return value
+				End If
+			End Using
 
 		End If
+
+		' Without a drop-down service the value stays as it is.
+		Return value
 
 	End Function
 

@@ -44,39 +44,43 @@ Public NotInheritable Class StringSourceEditor
 
 		If _editorService IsNot Nothing Then
 
-			Dim selector As New StringSourceListBox(value)
+			Using selector As New StringSourceListBox(value)
 
-			AddHandler selector.EnterPressed, AddressOf OnEnterPressed
-			AddHandler selector.EscapePressed, AddressOf OnEscapePressed
+				AddHandler selector.EnterPressed, AddressOf OnEnterPressed
+				AddHandler selector.EscapePressed, AddressOf OnEscapePressed
 
-			' This is reset before each drop-down. It stays False when the list closes without
-			' Enter or a click, for example on a click elsewhere, so the value is kept.
-			_EnterPressed = False
+				' This is reset before each drop-down. It stays False when the list closes without
+				' Enter or a click, for example on a click elsewhere, so the value is kept.
+				_EnterPressed = False
 
-			' Drop down la liste.
-			_editorService.DropDownControl(selector)
+				' Drop down la liste.
+				_editorService.DropDownControl(selector)
 
-			' The handlers are removed once DropDownControl returns, so the list keeps no
-			' reference to this editor.
-			RemoveHandler selector.EnterPressed, AddressOf OnEnterPressed
-			RemoveHandler selector.EscapePressed, AddressOf OnEscapePressed
+				' The handlers are removed once DropDownControl returns, so the list keeps no
+				' reference to this editor.
+				RemoveHandler selector.EnterPressed, AddressOf OnEnterPressed
+				RemoveHandler selector.EscapePressed, AddressOf OnEscapePressed
 
-			If _EnterPressed Then
+				If _EnterPressed Then
 
-				If selector.SelectedItem Is Nothing Then
-					' Pas d'item sélectionné -> la source ne change pas.
-					Return value
+					If selector.SelectedItem Is Nothing Then
+						' Pas d'item sélectionné -> la source ne change pas.
+						Return value
+					Else
+						' Sélection -> retour de l'objet.
+						Return selector.SelectedItem
+					End If
+
 				Else
-					' Sélection -> retour de l'objet.
-					Return selector.SelectedItem
+					' Annulation -> retour de la source d'entrée.
+					Return value
 				End If
-
-			Else
-				' Annulation -> retour de la source d'entrée.
-				Return value
-			End If
+			End Using
 
 		End If
+
+		' Without a drop-down service the source stays as it is.
+		Return value
 
 	End Function
 
