@@ -272,13 +272,13 @@ Friend Class ManageStrings
     Private Sub Strings_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Strings.KeyDown
         Try
 
-            ' Only Alt+Up and Alt+Down move the selection. All other keys reach the text box
-            ' untouched.
+            ' Only Alt+Up and Alt+Down move the selection, and the text box does not see them.
+            ' All other keys reach the text box untouched.
             If (e.KeyCode <> Keys.Down AndAlso e.KeyCode <> Keys.Up) OrElse Not e.Alt Then
                 Return
             End If
 
-            e.Handled = False
+            e.Handled = True
 
             Dim index As Integer
 
