@@ -227,6 +227,7 @@ Public NotInheritable Class FormManagerDesigner
         Return DirectCast(Component, IFormManagerService)
       Catch ex As Exception
         DumpLoadedAssemblies()
+        Throw
       End Try
     End Get
   End Property
