@@ -53,8 +53,8 @@ Friend NotInheritable Class OptionsEditorControl
 				DirectCast([Enum].GetValues(GetType(AutoCompleteOptions)), AutoCompleteOptions())
 
 			' Each enum member except None and AllowAddItem becomes one box. It is checked
-			' when it shares a bit with the current options. Example: with options 5, a member
-			' of value 4 is checked.
+			' when the current options hold all of its bits. Example: with options 5, a member
+			' of value 4 is checked, and with options 1, Default (&H21) is not.
 			For Each curOption As AutoCompleteOptions In values
 
 				Select Case curOption
@@ -69,7 +69,7 @@ Friend NotInheritable Class OptionsEditorControl
 
 						lstOptions.Items.Add( _
 							curOption, _
-							((curOption And _Options) <> 0))
+							((curOption And _Options) = curOption))
 
 				End Select
 

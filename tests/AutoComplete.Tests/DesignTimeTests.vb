@@ -74,6 +74,7 @@ Public Class DesignTimeTests
                            End Sub
              Assert.Equal(AutoCompleteOptions.Default Or AutoCompleteOptions.AutoAppend, options.EditValue(service, service, AutoCompleteOptions.Default))
              Assert.Equal(AutoCompleteOptions.Default Or AutoCompleteOptions.AutoAppend Or AutoCompleteOptions.AllowAddItem, options.EditValue(service, service, AutoCompleteOptions.Default Or AutoCompleteOptions.AllowAddItem))
+             Assert.Equal(AutoCompleteOptions.AutoSuggest Or AutoCompleteOptions.AutoAppend, options.EditValue(service, service, AutoCompleteOptions.AutoSuggest))
              service.Act = Sub(control)
                              checkAppend(control)
                              UI.Find(Of Button)(control, "cmdCancel").PerformClick()
