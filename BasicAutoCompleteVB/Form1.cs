@@ -1,121 +1,302 @@
-using System.ComponentModel;
-using System.Drawing;
+using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using QuabeTro.Windows.Forms.AutoComplete;
 
 namespace BasicAutoCompleteVB
 {
-	public partial class Form1
+	public partial class Form1 : Form
 	{
-		private IContainer components;
-
-		private FormManager _FormManager1;
-		private Label _Label1, _Label2, _Label3, _Label4, _Label5, _Label6, _Label7, _Label8, _Label9, _Label10, _Label11;
-		private TextBox _TextBox1, _TextBox2, _TextBox3, _TextBox4;
-
-		private void InitializeComponent()
+		[System.STAThread]
+		public static void Main()
 		{
-			this.components = new Container();
-			this.FormManager1 = new FormManager( this.components );
-			this.Label1 = new Label();
-			this.TextBox1 = new TextBox();
-			this.Label2 = new Label();
-			this.Label3 = new Label();
-			this.TextBox2 = new TextBox();
-			this.Label4 = new Label();
-			this.Label5 = new Label();
-			this.Label6 = new Label();
-			this.Label7 = new Label();
-			this.TextBox3 = new TextBox();
-			this.Label8 = new Label();
-			this.Label9 = new Label();
-			this.Label10 = new Label();
-			this.TextBox4 = new TextBox();
-			this.Label11 = new Label();
-			( (ISupportInitialize) this.FormManager1 ).BeginInit();
-			this.SuspendLayout();
-			//
-			// Label1
-			//
-			this.Label1.Location = new Point( 16, 12 );
-			this.Label1.Size = new Size( 448, 20 );
-			this.Label1.Text = "Each text box below is AutoComplete-enabled with another string source.";
-			//
-			// Label2, TextBox1, Label3: Registry
-			//
-			this.Label2.Location = new Point( 16, 44 );
-			this.Label2.Size = new Size( 100, 20 );
-			this.Label2.Text = "&Registry:";
-			this.TextBox1.Location = new Point( 120, 42 );
-			this.TextBox1.Name = "TextBox1";
-			this.TextBox1.Size = new Size( 344, 20 );
-			this.TextBox1.TabIndex = 0;
-			this.FormManager1.SetNamespace( this.TextBox1, "TextBox1" );
-			this.Label3.Location = new Point( 120, 66 );
-			this.Label3.Size = new Size( 344, 20 );
-			this.Label3.Text = "Suggests what was typed here before, saved on leaving the box.";
-			//
-			// Label4, TextBox2, Label5: File System
-			//
-			this.Label4.Location = new Point( 16, 96 );
-			this.Label4.Size = new Size( 100, 20 );
-			this.Label4.Text = "&File System:";
-			this.TextBox2.Location = new Point( 120, 94 );
-			this.TextBox2.Name = "TextBox2";
-			this.TextBox2.Size = new Size( 344, 20 );
-			this.TextBox2.TabIndex = 1;
-			this.FormManager1.SetStringSource( this.TextBox2, new FileSystemStringSource() );
-			this.Label5.Location = new Point( 120, 118 );
-			this.Label5.Size = new Size( 344, 20 );
-			this.Label5.Text = "Suggests the files and folders of the folder typed so far.";
-			//
-			// Label6, TextBox3, Label7: History List
-			//
-			this.Label6.Location = new Point( 16, 148 );
-			this.Label6.Size = new Size( 100, 20 );
-			this.Label6.Text = "&History List:";
-			this.TextBox3.Location = new Point( 120, 146 );
-			this.TextBox3.Name = "TextBox3";
-			this.TextBox3.Size = new Size( 344, 20 );
-			this.TextBox3.TabIndex = 2;
-			this.FormManager1.SetStringSource( this.TextBox3, new HistoryStringSource() );
-			this.Label7.Location = new Point( 120, 170 );
-			this.Label7.Size = new Size( 344, 20 );
-			this.Label7.Text = "Suggests the addresses typed into the browser before.";
-			//
-			// Label8, TextBox4, Label9: MRU Files
-			//
-			this.Label8.Location = new Point( 16, 200 );
-			this.Label8.Size = new Size( 100, 20 );
-			this.Label8.Text = "&MRU Files:";
-			this.TextBox4.Location = new Point( 120, 198 );
-			this.TextBox4.Name = "TextBox4";
-			this.TextBox4.Size = new Size( 344, 20 );
-			this.TextBox4.TabIndex = 3;
-			this.FormManager1.SetStringSource( this.TextBox4, new MostRecentlyUsedStringSource() );
-			this.Label9.Location = new Point( 120, 222 );
-			this.Label9.Size = new Size( 344, 20 );
-			this.Label9.Text = "Suggests the commands run most recently.";
-			//
-			// Label10, Label11
-			//
-			this.Label10.Location = new Point( 16, 256 );
-			this.Label10.Size = new Size( 448, 20 );
-			this.Label10.Text = "Start typing in any box to see the suggestions of its source.";
-			this.Label11.Location = new Point( 16, 278 );
-			this.Label11.Size = new Size( 448, 20 );
-			this.Label11.Text = "The sources are set in InitializeComponent, as the designer writes them.";
-			//
-			// Form1
-			//
-			this.ClientSize = new Size( 480, 310 );
-			this.Controls.AddRange( new Control[] { this.Label1, this.Label2, this.TextBox1, this.Label3, this.Label4, this.TextBox2, this.Label5, this.Label6, this.TextBox3, this.Label7, this.Label8, this.TextBox4, this.Label9, this.Label10, this.Label11 } );
-			this.FormBorderStyle = FormBorderStyle.FixedSingle;
-			this.MaximizeBox = false;
-			this.Name = "Form1";
-			this.Text = "Basic AutoComplete Sample";
-			( (ISupportInitialize) this.FormManager1 ).EndInit();
-			this.ResumeLayout( false );
+			Application.Run( new Form1() );
+		}
+
+		public Form1() => InitializeComponent();
+
+		protected override void Dispose( bool disposing )
+		{
+			if ( disposing && components != null ) components.Dispose();
+			base.Dispose( disposing );
+		}
+
+		private FormManager FormManager1
+		{
+			get => _FormManager1;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _FormManager1 is not null )
+				{
+				}
+
+				_FormManager1 = value;
+				if ( _FormManager1 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual Label Label1
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _Label1 is not null )
+				{
+				}
+
+				_Label1 = value;
+				if ( _Label1 is not null )
+				{
+				}
+			}
+
+			get => _Label1;
+		}
+
+		internal virtual TextBox TextBox1
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _TextBox1 is not null )
+				{
+				}
+
+				_TextBox1 = value;
+				if ( _TextBox1 is not null )
+				{
+				}
+			}
+
+			get => _TextBox1;
+		}
+
+		internal virtual Label Label2
+		{
+			get => _Label2;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _Label2 is not null )
+				{
+				}
+
+				_Label2 = value;
+				if ( _Label2 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual Label Label3
+		{
+			get => _Label3;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _Label3 is not null )
+				{
+				}
+
+				_Label3 = value;
+				if ( _Label3 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual TextBox TextBox2
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _TextBox2 is not null )
+				{
+				}
+
+				_TextBox2 = value;
+				if ( _TextBox2 is not null )
+				{
+				}
+			}
+
+			get => _TextBox2;
+		}
+
+		internal virtual Label Label4
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _Label4 is not null )
+				{
+				}
+
+				_Label4 = value;
+				if ( _Label4 is not null )
+				{
+				}
+			}
+
+			get => _Label4;
+		}
+
+		internal virtual Label Label5
+		{
+			get => _Label5;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _Label5 is not null )
+				{
+				}
+
+				_Label5 = value;
+				if ( _Label5 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual Label Label6
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _Label6 is not null )
+				{
+				}
+
+				_Label6 = value;
+				if ( _Label6 is not null )
+				{
+				}
+			}
+
+			get => _Label6;
+		}
+
+		internal virtual Label Label7
+		{
+			get => _Label7;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _Label7 is not null )
+				{
+				}
+
+				_Label7 = value;
+				if ( _Label7 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual TextBox TextBox3
+		{
+			get => _TextBox3;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _TextBox3 is not null )
+				{
+				}
+
+				_TextBox3 = value;
+				if ( _TextBox3 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual Label Label8
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _Label8 is not null )
+				{
+				}
+
+				_Label8 = value;
+				if ( _Label8 is not null )
+				{
+				}
+			}
+
+			get => _Label8;
+		}
+
+		internal virtual Label Label9
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _Label9 is not null )
+				{
+				}
+
+				_Label9 = value;
+				if ( _Label9 is not null )
+				{
+				}
+			}
+
+			get => _Label9;
+		}
+
+		internal virtual Label Label10
+		{
+			get => _Label10;
+
+			[MethodImpl( MethodImplOptions.Synchronized )]
+			set
+			{
+				if ( _Label10 is not null )
+				{
+				}
+
+				_Label10 = value;
+				if ( _Label10 is not null )
+				{
+				}
+			}
+		}
+
+		internal virtual TextBox TextBox4
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _TextBox4 is not null )
+				{
+				}
+
+				_TextBox4 = value;
+				if ( _TextBox4 is not null )
+				{
+				}
+			}
+
+			get => _TextBox4;
+		}
+
+		internal virtual Label Label11
+		{
+			[MethodImpl( MethodImplOptions.Synchronized )] set
+			{
+				if ( _Label11 is not null )
+				{
+				}
+
+				_Label11 = value;
+				if ( _Label11 is not null )
+				{
+				}
+			}
+
+			get => _Label11;
 		}
 	}
 }

@@ -462,7 +462,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
 
     ' Components that CanExtend rejects return Nothing. Others get a manager created on demand,
     ' even at run time.
-    If Not CType(Me, IExtenderProvider).CanExtend(component) Then Return Nothing
+    If Not CanExtend(component) Then Return Nothing
     Return EnsureComponentManager(CType(component, IComponent))
   End Function
 
@@ -572,7 +572,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
   ''' <param name="extendee"></param>
   ''' <returns></returns>
   ''' 
-  Private Function System_ComponentModel_IExtenderProvider_CanExtend( _
+  Private Function CanExtend( _
     ByVal extendee As Object) As Boolean _
     Implements IExtenderProvider.CanExtend
 
