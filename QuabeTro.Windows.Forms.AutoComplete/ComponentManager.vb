@@ -305,7 +305,7 @@ Partial Friend NotInheritable Class ComponentManager
   End Sub
 
   Protected Sub DisposeUnmanagedResources()
-    DirectCast(Me, IComponentManager).ReleaseAutoComplete()
+    ReleaseAutoComplete()
   End Sub
 
 #Region " Implements System.ComponentModel.ISupportInitialize "
@@ -455,7 +455,7 @@ Partial Friend NotInheritable Class ComponentManager
     End If
     ' An unset source reads as Nothing, which fails the TypeOf test, so this is a no-op until a
     ' real IStringSource is assigned.
-    If DesignTime OrElse Not TypeOf DirectCast(Me, IComponentManager).StringSource Is IStringSource Then Return
+    If DesignTime OrElse Not TypeOf StringSource Is IStringSource Then Return
     Dim newText As String = GetControlText(_Wrapper)
 
     If Common.Switch.TraceVerbose Then
@@ -463,10 +463,9 @@ Partial Friend NotInheritable Class ComponentManager
     End If
 
     Try
-      Dim stringSource As IStringSource = DirectCast(DirectCast(Me, IComponentManager).StringSource, IStringSource)
+      Dim stringSource As IStringSource = DirectCast(Me.StringSource, IStringSource)
       stringSource.AddString(newText)
       stringSource.Save()
-      stringSource = Nothing
     Catch exc As Exception
       If Common.Switch.TraceError Then
         Trace.WriteLine(exc.ToString(), "AutoComplete")
@@ -597,24 +596,24 @@ Partial Friend NotInheritable Class ComponentManager
       If Common.Switch.TraceVerbose Then
         Trace.WriteLine(GetType(ComponentManager).FullName & ".CreateAutoCompleteList: Entry", "AutoComplete")
       End If
-      If TypeOf DirectCast(Me, IComponentManager).StringSource Is ISystemStringSource Then
+      If TypeOf StringSource Is ISystemStringSource Then
         ' For easy integration with existing IStringSource implementations check the system string source first:
-        _AutoCompleteList = CType(DirectCast(Me, IComponentManager).StringSource, ISystemStringSource).CreateList()
+        _AutoCompleteList = CType(StringSource, ISystemStringSource).CreateList()
 
-      ElseIf TypeOf DirectCast(Me, IComponentManager).StringSource Is IStringSource Then
-        CType(DirectCast(Me, IComponentManager).StringSource, IStringSource).Load()
-        _AutoCompleteList = New StringSourceACListAdapter(CType(DirectCast(Me, IComponentManager).StringSource, IStringSource))
+      ElseIf TypeOf StringSource Is IStringSource Then
+        CType(StringSource, IStringSource).Load()
+        _AutoCompleteList = New StringSourceACListAdapter(CType(StringSource, IStringSource))
 
       ElseIf Common.Switch.TraceVerbose Then
-        Trace.WriteLine(GetType(ComponentManager).Name & ".CreateAutoCompleteList: Unsupported string source " & DirectCast(Me, IComponentManager).StringSource.GetType().FullName, "AutoComplete")
+        Trace.WriteLine(GetType(ComponentManager).Name & ".CreateAutoCompleteList: Unsupported string source " & StringSource.GetType().FullName, "AutoComplete")
       End If
       If _AutoCompleteList Is Nothing Then
         Return False
       End If
       If Common.Switch.TraceVerbose Then
         Trace.WriteLine(String.Format("{0}.CreateAutoCompleteList: '{1}' created.", GetType(ComponentManager).FullName, _AutoCompleteList.GetType().FullName), "AutoComplete")
-        If TypeOf DirectCast(Me, IComponentManager).StringSource Is RegistryStringSource Then
-          Trace.WriteLine(CType(DirectCast(Me, IComponentManager).StringSource, RegistryStringSource).ToTraceString(), "AutoComplete")
+        If TypeOf StringSource Is RegistryStringSource Then
+          Trace.WriteLine(CType(StringSource, RegistryStringSource).ToTraceString(), "AutoComplete")
         End If
       End If
       Return True
@@ -670,7 +669,7 @@ Partial Friend NotInheritable Class ComponentManager
       ' Saving happens only at run time and only when the owner enables AutoSaveStrings. Errors
       ' are traced so they never surface from the control's Validated event.
       If Runtime AndAlso _Owner.AutoSaveStrings Then
-        DirectCast(Me, IComponentManager).UpdateStringSource()
+        UpdateStringSource()
       End If
     Catch exc As Exception
       If Common.Switch.TraceError Then
@@ -693,7 +692,7 @@ Partial Friend NotInheritable Class ComponentManager
       If Common.Switch.TraceVerbose Then
         Trace.WriteLine(GetType(ComponentManager).Name & ".OnWrappedEditControlHandleRecreated: Recreating AC support", "AutoComplete")
       End If
-      DirectCast(Me, IComponentManager).ReleaseAutoComplete()
+      ReleaseAutoComplete()
       EnsureAutoCompleteObjectInitialized()
       If Common.Switch.TraceVerbose Then
         Trace.WriteLine(GetType(ComponentManager).Name & ".OnWrappedEditControlHandleRecreated: Exit success", "AutoComplete")

@@ -59,7 +59,7 @@ Public Class DataGridTextBoxColumnWrapper
 
         ' Same condition as the constructor, so removal targets only a grid that can be reached.
         If IsColumnValid(Column) Then
-            RemoveHandler CType(Column, DataGridColumnStyle).DataGridTableStyle.DataGrid.CurrentCellChanged, AddressOf HandleDataGridCurrentCellChanged
+            RemoveHandler Column.DataGridTableStyle.DataGrid.CurrentCellChanged, AddressOf HandleDataGridCurrentCellChanged
         End If
 
         MyBase.TearDown()
@@ -104,8 +104,8 @@ Public Class DataGridTextBoxColumnWrapper
     ''' True only when the column belongs to a table style that belongs to a DataGrid.
     ''' </summary>
     Private Shared Function IsColumnValid(ByVal column As DataGridTextBoxColumn) As Boolean
-        Return Not (CType(column, DataGridColumnStyle).DataGridTableStyle Is Nothing OrElse _
-                    CType(column, DataGridColumnStyle).DataGridTableStyle.DataGrid Is Nothing)
+        Return Not (column.DataGridTableStyle Is Nothing OrElse _
+                    column.DataGridTableStyle.DataGrid Is Nothing)
     End Function
 #End Region
 

@@ -547,7 +547,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
     Dim mgr As IComponentManager
     ' Only managers that exist at this point receive BeginInit.
     For Each mgr In _ComponentManagers.Values
-      CType(mgr, ISupportInitialize).BeginInit()
+      mgr.BeginInit()
     Next
   End Sub
 
@@ -560,7 +560,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
     ' Pass to all component managers
     Dim mgr As IComponentManager
     For Each mgr In _ComponentManagers.Values
-      CType(mgr, ISupportInitialize).EndInit()
+      mgr.EndInit()
     Next
   End Sub
 #End Region
@@ -666,7 +666,7 @@ Public NotInheritable Class FormManager : Inherits Component : Implements IExten
         ' Dispose all component managers
         Dim mgr As IComponentManager
         For Each mgr In _ComponentManagers.Values
-          CType(mgr, IDisposable).Dispose()
+          mgr.Dispose()
         Next
 
         ' Clear the collection
