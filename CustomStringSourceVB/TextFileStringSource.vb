@@ -66,11 +66,9 @@ Public Class TextFileStringSource
 		' Overwrites the whole file with one string per line, in insertion order.
 		Dim sw As StreamWriter = New StreamWriter(_FileName, False)
 		Try
-			Dim line As String
 			Dim e As StringEnumerator = _Strings.GetEnumerator()
 			Do While e.MoveNext
-				line = e.Current
-				sw.WriteLine(line)
+				sw.WriteLine(e.Current)
 			Loop
 		Finally
 			sw.Close()

@@ -206,7 +206,7 @@ Public NotInheritable Class FormManagerDesigner
       _RootComponentFullName = host.RootComponentClassName
       ' For "App.Forms.MainForm" the short name is "MainForm". With no dot, or only a leading
       ' dot at index 0, the full string is kept.
-      namePos = _RootComponentFullName.LastIndexOf(Char.Parse("."))
+      namePos = _RootComponentFullName.LastIndexOf("."c)
       If namePos > 0 Then
         componentName = _RootComponentFullName.Substring(namePos + 1)
       Else

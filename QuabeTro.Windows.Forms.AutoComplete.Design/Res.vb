@@ -24,9 +24,7 @@ Friend Class Res
 
 			Try
 
-				Dim resValue As String = String.Format(str, args)
-
-				Return resValue
+				Return String.Format(str, args)
 
 			Catch exc As Exception
 

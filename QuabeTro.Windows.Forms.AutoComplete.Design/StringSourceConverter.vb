@@ -43,9 +43,7 @@ Public NotInheritable Class StringSourceConverter
 
 			Dim ctor As System.Reflection.ConstructorInfo = _
 				value.GetType().GetConstructor(Type.EmptyTypes)
-			Dim id As New InstanceDescriptor(ctor, New Object() {})
-
-			Return id
+			Return New InstanceDescriptor(ctor, New Object() {})
 		Else
 			Return MyBase.ConvertTo(context, culture, value, destinationType)
 		End If

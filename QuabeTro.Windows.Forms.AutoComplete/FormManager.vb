@@ -999,9 +999,6 @@ Friend Class DataStringSource : Implements IStringSource
       pdcTemp = TypeDescriptor.GetProperties(list)
     End If
 
-    For Each p As PropertyDescriptor In pdcTemp
-    Next
-
     Return pdcTemp
 
   End Function
