@@ -9,9 +9,9 @@ namespace BasicAutoCompleteVB
 	{
 		private IContainer components;
 
-		private FormManager _FormManager1;
-		private Label _Label1, _Label2, _Label3, _Label4, _Label5, _Label6, _Label7, _Label8, _Label9, _Label10, _Label11;
-		private TextBox _TextBox1, _TextBox2, _TextBox3, _TextBox4;
+		private FormManager FormManager1;
+		private Label Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Label11;
+		private TextBox TextBox1, TextBox2, TextBox3, TextBox4;
 
 		private void InitializeComponent()
 		{
