@@ -39,7 +39,7 @@ Public Class DefaultInstaller
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
             If Not (components Is Nothing) Then
-                CType(components, IDisposable).Dispose()
+                components.Dispose()
             End If
         End If
         MyBase.Dispose(disposing)
