@@ -16,7 +16,7 @@ Partial Public Class MainForm
 		InitializeComponent()
 	End Sub
 
-	Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+	Private Sub MainForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 		Try
 			' The file is looked up beside the program's assembly, not in the working
 			' directory.
